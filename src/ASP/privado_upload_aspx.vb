@@ -200,11 +200,10 @@ Namespace ASP
             ' Assigning the field lets the class use formulario to reach this form.
             formulario = form
             form.ID = "formulario"
-            Dim content As LiteralControl = __BuildControl__control2()
             Dim accessor As IParserAccessor = form
             ' The literal becomes the form's only child, so all of the body markup renders inside
             ' the form tag.
-            accessor.AddParsedSubObject(content)
+            accessor.AddParsedSubObject(__BuildControl__control2())
             Me.__PageInspector_SetTraceData(New Object() {form, Nothing, 2219, 4192, False})
             Return form
         End Function
@@ -213,9 +212,8 @@ Namespace ASP
         Private Sub __BuildControlTree(ByVal __ctrl As privado_upload_aspx)
             ' The culture is set before the tree is built, so anything built afterward sees it.
             InitializeCulture()
-            Dim form As HtmlForm = __BuildControlformulario()
             Dim accessor As IParserAccessor = __ctrl
-            accessor.AddParsedSubObject(form)
+            accessor.AddParsedSubObject(__BuildControlformulario())
             ' With a render delegate, the page writes its own output through __Render__control1
             ' and does not render its children in order. The text around the form comes only from
             ' that method.
